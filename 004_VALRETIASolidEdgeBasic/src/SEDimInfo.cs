@@ -440,11 +440,11 @@ namespace VALRETIA.SolidEdge.Basic
 
         /// <summary>
         /// Releases this wrapper's reference right away instead of waiting for garbage collection;
-        /// null is ignored.
+        /// null and objects that are no COM objects are ignored.
         /// </summary>
         private void ReleaseCOM(object thisObject)
         {
-            if (thisObject != null)
+            if (thisObject != null && Marshal.IsComObject(thisObject))
             {
                 Marshal.ReleaseComObject(thisObject);
             }
