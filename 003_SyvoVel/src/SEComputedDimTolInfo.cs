@@ -1,6 +1,5 @@
 using System;
 using System.Text.RegularExpressions;
-using VALRETIA.Framework.Color;
 using VALRETIA.SolidEdge.Basic;
 
 namespace SyvoVel

@@ -8,7 +8,6 @@ using System.Runtime.InteropServices;
 using VALRETIA.Framework.Text;
 
 using VALRETIA.SolidEdge.Basic;
-using VALRETIA.Framework.Unit;
 
 namespace SyvoVel
 {
