@@ -28,7 +28,7 @@ Public Class FormTransAdmin
         BtnSave.Enabled = False
         ' This relative path is resolved against the current working directory, not the
         ' executable's folder.
-        Dim FileName As String = "Preferences\Translations.xml"
+        Dim FileName As String = IO.Path.Combine("Preferences", "Translations.xml")
         If Not IO.File.Exists(FileName) Then
             ' If the registry lookup gave an empty path, Path.Combine yields just
             ' "Translations.xml", resolved against the working directory like the first try.
@@ -288,7 +288,7 @@ Public Class FormTransAdmin
 
     Private Sub BtnHelp_Click(sender As Object, e As EventArgs) Handles BtnHelp.Click
         ' Relative help path, resolved against the working directory.
-        Help.ShowHelp(Me, ".\Docs\hilfe.html")
+        Help.ShowHelp(Me, IO.Path.Combine(".", "Docs", "hilfe.html"))
     End Sub
 
     Private Sub MenuDeleteKey_Click(sender As Object, e As EventArgs) Handles MenuDeleteKey.Click
