@@ -288,7 +288,7 @@ Public Class FormTransAdmin
 
     Private Sub BtnHelp_Click(sender As Object, e As EventArgs) Handles BtnHelp.Click
         ' Relative help path, resolved against the working directory.
-        Help.ShowHelp(Me, IO.Path.Combine(".", "Docs", "hilfe.html"))
+        Help.ShowHelp(Me, ".\Docs\hilfe.html")
     End Sub
 
     Private Sub MenuDeleteKey_Click(sender As Object, e As EventArgs) Handles MenuDeleteKey.Click

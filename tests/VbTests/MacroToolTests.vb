@@ -22,15 +22,15 @@ Public Class MacroToolTests
 
     <Fact>
     Public Sub PreferencesLanguageFileComesFirstAndMissingKeyKeepsBuiltInText()
-        Dim prefs As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Preferences")
-        Directory.CreateDirectory(Path.Combine(prefs, "Languages"))
+        Dim languages As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Preferences", "Languages")
+        Directory.CreateDirectory(languages)
         Try
-            File.WriteAllText(Path.Combine(prefs, "Languages", "MacRun_fr-FR.xml"),
+            File.WriteAllText(Path.Combine(languages, "MacRun_fr-FR.xml"),
                 "<Language><Text Key=""VALRETIATool.ToolName"">Lanceur de macros</Text></Language>")
             Assert.Equal({"fr-FR", "Lanceur de macros", "Start configured Macros/Programs from VALRETIA SE Tool Addin"},
                          ToolInfoInHost.Run("fr-FR").Skip(2))
         Finally
-            Directory.Delete(prefs, True)
+            Directory.Delete(languages, True)
         End Try
     End Sub
 
