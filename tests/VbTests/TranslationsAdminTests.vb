@@ -52,6 +52,23 @@ Public Class TranslationsAdminTests
     End Sub
 
     <Fact>
+    Public Sub WithoutPreferencesFolderTheRegistryPathIsOpened()
+        Dim globalFolder As String = Path.Combine(Folder, "Global")
+        Directory.CreateDirectory(globalFolder)
+        File.Move(SampleFile, Path.Combine(globalFolder, "Translations.xml"))
+        Dim key As String = FormTransAdmin.ToolsRegistryPath(False, "108")
+        Microsoft.Win32.Registry.SetValue(key, "GlobalPreferencesPath", globalFolder)
+        Try
+            Using form = OpenForm()
+                Assert.Equal(Path.Combine(globalFolder, "Translations.xml"), form.Translations.SourceFile)
+                Assert.Equal(3, form.CboCategory.Items.Count)
+            End Using
+        Finally
+            Microsoft.Win32.Registry.LocalMachine.OpenSubKey(key.Substring(key.IndexOf("\"c) + 1), True).DeleteValue("GlobalPreferencesPath")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BrowseCategoriesLanguagesKeysAndTranslations()
         Dim trans As New LangTranslationsEdit(SampleFile)
         Assert.Equal({"EN", "DE", "FR"}, trans.GetLanguages())
