@@ -227,20 +227,20 @@ namespace BrightIdeasSoftware
         {
             base.OnMouseClick(e);
             if (e.Button != MouseButtons.Left) return;
-            if (CellEditActivation != CellEditActivateMode.SingleClick && CellEditActivation != CellEditActivateMode.SingleClickAlways) return;
-            OLVListItem item;
-            int column;
-            HitCell(e.Location, out item, out column);
-            if (column >= 0) StartCellEdit(item, column);
+            if (CellEditActivation == CellEditActivateMode.SingleClick || CellEditActivation == CellEditActivateMode.SingleClickAlways) EditCellAt(e.Location);
         }
 
         protected override void OnMouseDoubleClick(MouseEventArgs e)
         {
             base.OnMouseDoubleClick(e);
-            if (CellEditActivation != CellEditActivateMode.DoubleClick) return;
+            if (CellEditActivation == CellEditActivateMode.DoubleClick) EditCellAt(e.Location);
+        }
+
+        private void EditCellAt(Point location)
+        {
             OLVListItem item;
             int column;
-            HitCell(e.Location, out item, out column);
+            HitCell(location, out item, out column);
             if (column >= 0) StartCellEdit(item, column);
         }
 
