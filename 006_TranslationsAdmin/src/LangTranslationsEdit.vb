@@ -78,8 +78,9 @@ Public Class LangTranslationsEdit
     ''' <summary>The categories that have a name in the language at LangIndex, with that name.</summary>
     Public Function GetTranslatedCategories(LangIndex As Integer) As List(Of CategoryTranslated)
         Dim code As String = Language(LangIndex)
-        Return GetCategories().Where(Function(c) Categories(c.CatID).Names.ContainsKey(code)).
-            Select(Function(c) New CategoryTranslated With {.CatID = c.CatID, .CatName = c.CatName, .Translation = Categories(c.CatID).Names(code)}).ToList()
+        Dim translated As List(Of CategoryTranslated) = GetCategories().Where(Function(c) Categories(c.CatID).Names.ContainsKey(code)).ToList()
+        translated.ForEach(Sub(c) c.Translation = Categories(c.CatID).Names(code))
+        Return translated
     End Function
 
     ''' <summary>The keys of a category with their text in the language at LangIndex (the primary language for 0) and their number of languages.</summary>
