@@ -496,7 +496,7 @@ Public Class FormTransAdmin
         Else
             ContextMenuKey.Items(1).Enabled = True ' edit
             ContextMenuKey.Items(2).Enabled = True ' delete all
-            ContextMenuKey.Items(3).Enabled = True ' delete for specified language
+            ContextMenuKey.Items(3).Enabled = SecLang <> PrimLang ' delete for specified language
             Return ContextMenuKey
         End If
     End Function

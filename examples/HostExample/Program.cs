@@ -5,7 +5,6 @@ using System.IO;
 using SolidEdgeFramework_VALRETIA;
 using SolidEdgeFrameworkSupport_VALRETIA;
 using SolidEdgePart_VALRETIA;
-using VALRETIA.SolidEdge.Basic;
 using VALRETIATool.VALRETIAToolInterfaces;
 
 namespace HostExample
@@ -62,7 +61,7 @@ namespace HostExample
                 Console.WriteLine("Command {0}:   {1} - {2} (group {3}, icon {4}, style {5})", i, tool.GetCommandText(i),
                     tool.GetCommandDescription(i), tool.GetCommandGroup(i), tool.GetCommandIconFile(i), tool.GetCommandStyle(i));
             }
-            Console.WriteLine("Part environment commands: " + string.Join(", ", tool.GetEnvironmentCommands(CategoryIDs.SEPart.ToString("B"))));
+            Console.WriteLine("Part environment commands: " + string.Join(", ", tool.GetEnvironmentCommands("{26618396-09D6-11d1-BA07-080036230602}")));
 
             object doc = part;
             app.RunCommand(CamCommandID, () => tool.StartCommand(0, ref doc));

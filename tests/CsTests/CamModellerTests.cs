@@ -105,10 +105,11 @@ namespace CsTests
             Assert.Equal("Create the CAM model from the dimensions' tolerances", tool.GetCommandDescription(0));
             Assert.Equal("VALRETIA", tool.GetCommandGroup(0));
             Assert.Equal("CamMod.bmp", Path.GetFileName(tool.GetCommandIconFile(0)));
+            Assert.True(File.Exists(tool.GetCommandIconFile(0)));
             Assert.Equal(1, tool.GetCommandStyle(0));
-            Assert.Equal(new[] { 0 }, tool.GetEnvironmentCommands(CategoryIDs.SEPart.ToString("B").ToUpper()));
-            Assert.Equal(new[] { 0 }, tool.GetEnvironmentCommands(CategoryIDs.SESheetMetal.ToString("B")));
-            Assert.Null(tool.GetEnvironmentCommands(CategoryIDs.SEDraft.ToString("B")));
+            Assert.Equal(new[] { 0 }, tool.GetEnvironmentCommands("{26618396-09D6-11d1-BA07-080036230602}"));
+            Assert.Equal(new[] { 0 }, tool.GetEnvironmentCommands("{26618398-09d6-11d1-ba07-080036230602}"));
+            Assert.Null(tool.GetEnvironmentCommands("{08244193-B78D-11D2-9216-00C04F79BE98}"));
             Assert.True(tool.TerminateTool());
             Assert.Equal(0, tool.GetCommandCount());
         }

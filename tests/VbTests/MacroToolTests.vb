@@ -41,7 +41,9 @@ Public Class MacroToolTests
         Assert.Equal({"SEDraft,Cmd1,Cmd2", "SEPart,Cmd2", "SEAssembly,Cmd1"}, props.ListCommandEnv)
         Dim env As Guid
         Assert.Equal({0, 1}, props.GetEnvList("SEDraft,Cmd1,Cmd2", env))
-        Assert.Equal(VALRETIA.SolidEdge.Basic.CategoryIDs.SEDraft, env)
+        Assert.Equal(New Guid("08244193-B78D-11D2-9216-00C04F79BE98"), env)
+        Assert.Equal({0}, props.GetEnvList("SEAssembly,Cmd1", env))
+        Assert.Equal(New Guid("26618395-09D6-11d1-BA07-080036230602"), env)
     End Sub
 
     <Fact>
@@ -52,7 +54,7 @@ Public Class MacroToolTests
         Assert.Null(props.GetEnvList("separt,Cmd1", env))
         Assert.Equal(Guid.Empty, env)
         Assert.Equal({1}, props.GetEnvList(" SEPart , Cmd9, Cmd2", env))
-        Assert.Equal(VALRETIA.SolidEdge.Basic.CategoryIDs.SEPart, env)
+        Assert.Equal(New Guid("26618396-09D6-11d1-BA07-080036230602"), env)
     End Sub
 End Class
 

@@ -48,6 +48,12 @@ Public Class TranslationsAdminTests
             Assert.True(form.MenuDeleteCat.Enabled)
             Assert.Same(form.ContextMenuKey, form.DecideRightClickMenu(Nothing, Nothing))
             Assert.False(form.ContextMenuKey.Items(1).Enabled)
+            Dim key As Object = CType(form.LangKeyList.Items(0), BrightIdeasSoftware.OLVListItem).RowObject
+            form.DecideRightClickMenu(key, Nothing)
+            Assert.False(form.MenuDeleteKeyLang.Enabled)
+            form.CboLang.SelectedIndex = 1
+            form.DecideRightClickMenu(key, Nothing)
+            Assert.True(form.MenuDeleteKeyLang.Enabled)
         End Using
     End Sub
 
