@@ -28,7 +28,7 @@ Public Class ToolGlobalPreferences
     ''If 1 means all settings have been written into the file (and are not the property defaults)
     Dim _FilePrefsVersion As Integer = 0
 
-    <System.ComponentModel.DefaultValue(1)> _
+    <System.ComponentModel.DefaultValue(0)> _
     <Description("Version of these preferences = 1, do NOT change"), _
     Category("Class"), _
     DisplayName("FilePrefsVersion")> _

@@ -50,5 +50,10 @@ Public Class Tool11PreferencesTests
         Assert.Equal(0.02, a4.StartY)
         Assert.Equal(1.0, prefs.StartPos.LookupByPaperSize(ToolGlobalPreferences.PaperSize.IsoA0Wide).StartX)
         Assert.Equal(5, prefs.StartPos.Count)
+
+        Dim serializer As New XmlSerializer(GetType(ToolGlobalPreferences))
+        Dim writer As New StringWriter()
+        serializer.Serialize(writer, prefs)
+        Assert.Equal(1, CType(serializer.Deserialize(New StringReader(writer.ToString())), ToolGlobalPreferences).FilePrefsVersion)
     End Sub
 End Class
