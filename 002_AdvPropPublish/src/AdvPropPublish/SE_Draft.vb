@@ -78,7 +78,10 @@ Module SE_Draft
 
          If Not String.IsNullOrEmpty(_SheetCountPropertyName) Then
             oSection = oSheet.Section
-            SetDocCustomProperty(oDoc, _SheetCountPropertyName, oSection.Sheets.Count)
+            Dim oSheets As Object = oSection.Sheets
+            SetDocCustomProperty(oDoc, _SheetCountPropertyName, oSheets.Count)
+            ReleaseCOM(oSheets)
+            ReleaseCOM(oSection)
          End If
 
          If _ViewScaleEnabled Then
@@ -120,8 +123,8 @@ Module SE_Draft
 
             g_Logging.WriteLog("DFT ", 4, "Act. sheet: " & oSheet.Name & "-> Scale: " & _MainScaleText)
             g_Logging.WriteLog("DFT ", 4, "Scale List: " & MainScaleList)
-            ReleaseCOM(oSheet)
          End If
+         ReleaseCOM(oSheet)
 
       End If
 

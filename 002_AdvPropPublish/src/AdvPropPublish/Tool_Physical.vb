@@ -391,9 +391,8 @@ Namespace AdvPropPublish
 
         ''' <summary>
         ''' Returns True when the stored version text differs from the current geometric version.
-        ''' Only the three non-synchronous types are read. Any other type, synchronous ones
-        ''' included, compares against "0". An exception is swallowed and the function returns
-        ''' False.
+        ''' Part, sheet-metal and assembly documents, synchronous ones included, are read. Any other
+        ''' type compares against "0". An exception is swallowed and the function returns False.
         ''' </summary>
         Public Function IsDocumentGeoChanged(ByVal thisDocument As SolidEdgeFramework_VALRETIA.SolidEdgeDocument) As Boolean
 
@@ -405,11 +404,11 @@ Namespace AdvPropPublish
                 OldVersion = VALRETIA.SolidEdge.Basic.SEProperties.GetDocCustomProperty(thisDocument, "__PAP_Phys_Version")
                 NewVersion = 0
                 Select Case thisDocument.Type
-                    Case SolidEdgeFramework_VALRETIA.DocumentTypeConstants.igPartDocument
+                    Case SolidEdgeFramework_VALRETIA.DocumentTypeConstants.igPartDocument, SolidEdgeFramework_VALRETIA.DocumentTypeConstants.igSyncPartDocument
                         NewVersion = TryCast(thisDocument, SolidEdgePart_VALRETIA.PartDocument).GeometricVersion
-                    Case SolidEdgeFramework_VALRETIA.DocumentTypeConstants.igSheetMetalDocument
+                    Case SolidEdgeFramework_VALRETIA.DocumentTypeConstants.igSheetMetalDocument, SolidEdgeFramework_VALRETIA.DocumentTypeConstants.igSyncSheetMetalDocument
                         NewVersion = TryCast(thisDocument, SolidEdgePart_VALRETIA.SheetMetalDocument).GeometricVersion
-                    Case SolidEdgeFramework_VALRETIA.DocumentTypeConstants.igAssemblyDocument
+                    Case SolidEdgeFramework_VALRETIA.DocumentTypeConstants.igAssemblyDocument, SolidEdgeFramework_VALRETIA.DocumentTypeConstants.igSyncAssemblyDocument
                         NewVersion = TryCast(thisDocument, SolidEdgeAssembly_VALRETIA.AssemblyDocument).GeometricVersion
 
                 End Select
@@ -727,8 +726,8 @@ Namespace AdvPropPublish
                     If FlatPatterns.Count >= MaxIndex Then
                         RetVal = FlatPatterns.Item(MaxIndex)
                         ' The body name is taken from the design model with the same index as the
-                        ' chosen flat pattern.
-                        g_Logging.WriteLog(4, "Found Flat model from  : " & Models.Item(MaxIndex).BodyName)
+                        ' chosen flat pattern, or from the last one when there are fewer design models.
+                        g_Logging.WriteLog(4, "Found Flat model from  : " & Models.Item(Math.Min(MaxIndex, Models.Count)).BodyName)
                     Else
                         g_Logging.WriteLog(4, "No Flat model found")
                     End If
