@@ -89,12 +89,12 @@ Public Class VALRETIAToolInfo
             m_Nls.Language = Culture
         End If
 
-        ' The loaded language is returned, or "" when both it and the default fail. When the
-        ' requested culture already is the default, a failure still returns m_Nls.Language.
+        ' The loaded language is returned, or "" when both it and the default fail.
         SetMyLanguage = m_Nls.Language
 
         If Me.m_Nls.LastError <> "" Then
             MsgBox("Language file error: " & Me.m_Nls.LastError, MsgBoxStyle.Exclamation, MY_NAME)
+            SetMyLanguage = ""
             If Culture <> MY_TOOL_DEFAULT_LANGUAGE Then
                 'if culture <> default, try that before giving up
                 m_Nls.Language = MY_TOOL_DEFAULT_LANGUAGE

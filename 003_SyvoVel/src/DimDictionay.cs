@@ -174,9 +174,15 @@ namespace SyvoVel
                   SolidEdgeFrameworkSupport_VALRETIA.Dimension SEDim = VList.Item(i) as SolidEdgeFrameworkSupport_VALRETIA.Dimension;
                   if (SEDim != null)
                   {
-                    D = new SEComputedDimTolInfo(SEDim, (bool)VALRETIA.SolidEdge.Basic.FixValues.GetDisplayValue);
-                    this.Add(D.SystemName, D);
-                    ToolBase.ReleaseCOM(SEDim);
+                    try
+                    {
+                      D = new SEComputedDimTolInfo(SEDim, (bool)VALRETIA.SolidEdge.Basic.FixValues.GetDisplayValue);
+                      this.Add(D.SystemName, D);
+                    }
+                    finally
+                    {
+                      ToolBase.ReleaseCOM(SEDim);
+                    }
                   }
                 }
                 catch { }

@@ -78,8 +78,8 @@ namespace SyvoVel
 
         /// <summary>
         /// Returns the culture that actually loaded: "de-DE" if the requested language failed but
-        /// German loaded, and an empty string if both failed. The name and description stay at
-        /// their defaults whenever the language file reports an error.
+        /// German loaded, and an empty string if both failed. The name and description come from the
+        /// language that loaded, and are the built-in texts when none did.
         /// </summary>
         private string SetMyLanguage(string Culture)
         {
@@ -101,6 +101,7 @@ namespace SyvoVel
           if (_Nls.LastError != "")
           {
             MessageBox.Show("Language file error: " + _Nls.LastError, "CAM Modeller", MessageBoxButtons.OK, MessageBoxIcon.Warning);
+            SetCulture = "";
             if (Culture != "de-DE")
             {
               _Nls.Language = "de-DE";
@@ -115,22 +116,19 @@ namespace SyvoVel
               }
             }
           }
-          else
+          m_ToolName = _Nls.GetNLString("VALRETIATool.ToolName", ref RC);
+          // A positive RC means the key lookup failed, so the built-in German text is kept.
+          if (RC > 0)
           {
-            m_ToolName = _Nls.GetNLString("VALRETIATool.ToolName", ref RC);
-            // A positive RC means the key lookup failed, so the built-in German text is kept.
-            if (RC > 0)
-            {
-              m_ToolName = "CAM Modeller";
-            }
+            m_ToolName = "CAM Modeller";
+          }
 
-            // RC is passed by reference and overwritten by this lookup, so this check reflects
-            // only the description key.
-            m_ToolDescription = _Nls.GetNLString("VALRETIATool.ToolDesc", ref RC);
-            if (RC > 0)
-            {
-              m_ToolDescription = "Aus Maß Toleranzen ein Mindest-/Höchst-/Mittelmodell erzeugen";
-            }
+          // RC is passed by reference and overwritten by this lookup, so this check reflects
+          // only the description key.
+          m_ToolDescription = _Nls.GetNLString("VALRETIATool.ToolDesc", ref RC);
+          if (RC > 0)
+          {
+            m_ToolDescription = "Aus Maß Toleranzen ein Mindest-/Höchst-/Mittelmodell erzeugen";
           }
           return SetCulture;
         }
