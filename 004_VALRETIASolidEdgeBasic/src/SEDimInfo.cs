@@ -217,7 +217,7 @@ namespace VALRETIA.SolidEdge.Basic
             try
             {
                 // Any failure in this block stops reading at that point, so later fields keep
-                // their defaults and no error reaches the caller.
+                // their defaults and the dimension is flagged as in error.
                 _Name = SEDim.get_Name();
                 _DisplayName = SEDim.DisplayName;
                 _SystemName = SEDim.SystemName;
@@ -253,6 +253,7 @@ namespace VALRETIA.SolidEdge.Basic
             catch
             {
                 //  Could not get the base values for the dimension
+                _DimError = true;
             }
         }
 
@@ -400,10 +401,12 @@ namespace VALRETIA.SolidEdge.Basic
                         }
                         blnDimFound = true;
                         break;
-                    // This type never reads bracket text, so with brackets on the result becomes
-                    // the text plus a trailing "/".
                     case DimTypeConstants.igFreeformCylindricalFace:
                         SeDispData.GetTextAtIndex(1, ref strTemp, ref X, ref Y, ref W, ref H, ref FontSize, ref Junk, ref Junk, ref Junk, ref Junk);
+                        if (DiamBrackts)
+                        {
+                            SeDispData.GetTextAtIndex(2, ref strBracketTemp, ref X, ref Y, ref W, ref H, ref FontSize, ref Junk, ref Junk, ref Junk, ref Junk);
+                        }
                         blnDimFound = true;
                         break;
                     // Unlisted types return false with empty text.

@@ -52,32 +52,42 @@ namespace VALRETIA.SolidEdge.Basic
                     return null;
             }
 
-            //  Move through the CSV to find the thread table
-            // This should have 5 fields per row
-            int fieldCount = _csv.FieldCount;
-            // Only a five-field section is read; any other width returns null, which callers must
-            // tell apart from an empty list (section found, no match).
-            if (fieldCount == 5)
+            try
             {
-                List<string> ThreadList = new List<string>();
-                while (_csv.ReadNextRecord())
+                //  Move through the CSV to find the thread table
+                // This should have 5 fields per row
+                int fieldCount = _csv.FieldCount;
+                // Only a five-field section is read; any other width returns null, which callers must
+                // tell apart from an empty list (section found, no match).
+                if (fieldCount == 5)
                 {
-                    // Column 0 holds the diameter and column 3 the thread name; every matching row
-                    // adds its name, so duplicates are kept.
-                    if (DiameterMatch(Diameter, _csv[0]))
+                    List<string> ThreadList = new List<string>();
+                    while (_csv.ReadNextRecord())
                     {
-                        ThreadList.Add(_csv[3]);
+                        // Column 0 holds the diameter and column 3 the thread name; every matching row
+                        // adds its name, so duplicates are kept.
+                        if (DiameterMatch(Diameter, _csv[0]))
+                        {
+                            ThreadList.Add(_csv[3]);
+                        }
                     }
+                    _csv.Dispose();
+                    _csv = null;
+                    return ThreadList;
                 }
+
+                //Failed to find thread section
                 _csv.Dispose();
                 _csv = null;
-                return ThreadList;
+                return null;
             }
-
-            //Failed to find thread section
-            _csv.Dispose();
-            _csv = null;
-            return null;
+            catch
+            {
+                // A row that cannot be read still closes the reader and its file.
+                _csv.Dispose();
+                _csv = null;
+                throw;
+            }
      }
 
         /// <summary>
@@ -107,30 +117,40 @@ namespace VALRETIA.SolidEdge.Basic
                     return null;
             }
 
-            //  Move through the CSV to find the thread table
-            // This should have 5 fields per row
-            int fieldCount = _csv.FieldCount;
-            if (fieldCount == 5)
+            try
             {
-                List<string> ThreadList = new List<string>();
-                while (_csv.ReadNextRecord())
+                //  Move through the CSV to find the thread table
+                // This should have 5 fields per row
+                int fieldCount = _csv.FieldCount;
+                if (fieldCount == 5)
                 {
-                    // IndexOf is a linear search, so a long list of classes for one diameter costs
-                    // quadratic time; matching is case-sensitive.
-                    if (DiameterMatch(Diameter, _csv[0]) && ThreadList.IndexOf(_csv[4]) < 0)
+                    List<string> ThreadList = new List<string>();
+                    while (_csv.ReadNextRecord())
                     {
-                        ThreadList.Add(_csv[4]);
+                        // IndexOf is a linear search, so a long list of classes for one diameter costs
+                        // quadratic time; matching is case-sensitive.
+                        if (DiameterMatch(Diameter, _csv[0]) && ThreadList.IndexOf(_csv[4]) < 0)
+                        {
+                            ThreadList.Add(_csv[4]);
+                        }
                     }
+                    _csv.Dispose();
+                    _csv = null;
+                    return ThreadList;
                 }
+
+                //Failed to find thread section
                 _csv.Dispose();
                 _csv = null;
-                return ThreadList;
+                return null;
             }
-
-            //Failed to find thread section
-            _csv.Dispose();
-            _csv = null;
-            return null;
+            catch
+            {
+                // A row that cannot be read still closes the reader and its file.
+                _csv.Dispose();
+                _csv = null;
+                throw;
+            }
         }
 
         /// <summary>
