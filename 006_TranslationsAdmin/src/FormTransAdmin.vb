@@ -393,12 +393,13 @@ Public Class FormTransAdmin
             newLang = msgdlg.TBoxValue1.Text.Trim
             Try
                 ' CultureInfo throws for unknown culture names. The language is then not added,
-                ' and no message is shown.
-                Dim ci As New CultureInfo(msgdlg.TBoxValue1.Text)
+                ' and the reason is shown.
+                Dim ci As New CultureInfo(newLang)
                 ' The stored language name is the culture's English name, not the disabled second
                 ' field.
                 Translations.AddLanguage(newLang, ci.EnglishName)
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             End Try
 
             InitTablesAndCombos()
