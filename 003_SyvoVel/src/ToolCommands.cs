@@ -29,7 +29,7 @@ namespace SyvoVel
             {
                 return;
             }
-            DimDictionay Dims = new DimDictionay();
+            DimDictionary Dims = new DimDictionary();
             Dims.ProcessOption = UserModelOptions.CopyVariables;
             Dims.ReadPartDims(PartDoc);
 

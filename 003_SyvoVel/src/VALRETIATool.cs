@@ -39,7 +39,7 @@ namespace SyvoVel
         string[] _CommandGroups = new string[MY_TOOL_COMMAND_COUNT];
         string[] _CommandIcons = new string[MY_TOOL_COMMAND_COUNT];
         int[] _CommandStyles = new int[MY_TOOL_COMMAND_COUNT];
-        private bool _CommmandsUnlocked = false;
+        private bool _CommandsUnlocked = false;
 
         /// <summary>
         /// Two environment slots; GetEnvironmentCommands compares against their EnvCatid values in
@@ -149,7 +149,7 @@ namespace SyvoVel
         {
             // Commands do nothing until they are unlocked. Out-of-range indexes and a missing
             // document return without doing anything.
-            if (_CommmandsUnlocked)
+            if (_CommandsUnlocked)
             {
               // this tool has only one command
               if (CmdIndex >= MY_TOOL_COMMAND_COUNT)

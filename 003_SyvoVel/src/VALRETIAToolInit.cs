@@ -33,7 +33,7 @@ namespace SyvoVel
             m_EdgeAppEvents.BeforeCommandRun += EdgeAppEvents_BeforeCommandRun;
             m_EdgeAppEvents.AfterCommandRun += EdgeAppEvents_AfterCommandRun;
 
-            _CommmandsUnlocked = CheckSEVersion(_SEApplication, new VALRETIAToolInfo().GetToolSEVersion());
+            _CommandsUnlocked = CheckSEVersion(_SEApplication, new VALRETIAToolInfo().GetToolSEVersion());
             return true;
         }
 

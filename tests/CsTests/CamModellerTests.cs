@@ -160,12 +160,12 @@ namespace CsTests
         [Fact]
         public void ReadPartDimsTakesDimensionsOnly()
         {
-            var dims = new DimDictionay { ProcessOption = UserModelOptions.CopyVariables };
+            var dims = new DimDictionary { ProcessOption = UserModelOptions.CopyVariables };
             dims.ReadPartDims(_part);
             Assert.Equal(new[] { "ExtrudedProtrusion_1", "Hole_1" }, dims.Keys);
             Assert.Equal(SEComputedDimTolInfo.DimFeature.FeatureOK, dims["Hole_1"].FeatureDim);
 
-            var none = new DimDictionay { ProcessOption = 0 };
+            var none = new DimDictionary { ProcessOption = 0 };
             none.ReadPartDims(_part);
             Assert.Empty(none);
         }

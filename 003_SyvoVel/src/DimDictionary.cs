@@ -11,7 +11,7 @@ namespace SyvoVel
     /// Dimension info keyed by each dimension's system name; adding a duplicate system name throws
     /// inside the read loop, so that dimension is skipped.
     /// </summary>
-    internal class DimDictionay : Dictionary<string, SEComputedDimTolInfo>
+    internal class DimDictionary : Dictionary<string, SEComputedDimTolInfo>
     {
         /// <summary>
         /// Number of variables queried in the last read; set before the init progress event so
