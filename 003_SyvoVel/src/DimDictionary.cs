@@ -158,8 +158,8 @@ namespace SyvoVel
               // because the base constructor computes its values from them.
               SEDimTolInfo.SEClassesFile = SEClassesFile;
               SEDimTolInfo.ProcessUnitTolerances = true;
-              SEDimTolInfo.LimitDecimals = (int)VALRETIA.SolidEdge.Basic.FixValues.LimitDecimals;
-              SEDimInfo.ShowTrailingZeros = (bool)VALRETIA.SolidEdge.Basic.FixValues.WithTrailingZeros;
+              SEDimTolInfo.LimitDecimals = FixValues.LimitDecimals;
+              SEDimInfo.ShowTrailingZeros = FixValues.WithTrailingZeros;
 
               // The COM variable list is 1-based, so the loop runs from 1 to Count inclusive.
               for (int i = 1; i <= VList.Count; i++)
@@ -176,7 +176,7 @@ namespace SyvoVel
                   {
                     try
                     {
-                      D = new SEComputedDimTolInfo(SEDim, (bool)VALRETIA.SolidEdge.Basic.FixValues.GetDisplayValue);
+                      D = new SEComputedDimTolInfo(SEDim, FixValues.GetDisplayValue);
                       this.Add(D.SystemName, D);
                     }
                     finally

@@ -97,8 +97,6 @@ namespace SyvoVel
             _CommandIcons = null;
             _CommandStyles = null;
 
-            SolidEdgeFramework_VALRETIA.ISEApplicationEvents_Event L_EdgeAppEvents = m_EdgeAppEvents;
-
             // The loop stops at Length - 1, so the last environment's CommandIdxs is not cleared
             // here; the whole array is dropped just after.
             for (int i = 0; i < _Environments.Length - 1; i++)
