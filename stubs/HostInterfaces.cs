@@ -33,11 +33,3 @@ namespace VALRETIATool.VALRETIAToolInterfaces
         Collection<int> GetEnvironmentCommands(string EnvCatid);
     }
 }
-
-namespace VALRETIATool.VALRETIAToolInterfaces1
-{
-    /// <summary>The same tool-info interface under the name that the Macro Runner uses.</summary>
-    public interface IPBUToolInfo : VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo
-    {
-    }
-}

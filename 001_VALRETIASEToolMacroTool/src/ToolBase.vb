@@ -97,20 +97,18 @@ Module ToolBase
                 ThisForm.Left = FrmLeft
                 ' Example: if top 120 is requested and the docked form then reports 100, TopDelta
                 ' becomes 20.
-                TopDelta = CInt(FrmTop - ThisForm.Top)
-                LeftDelta = CInt(FrmLeft - ThisForm.Left)
+                TopDelta = FrmTop - ThisForm.Top
+                LeftDelta = FrmLeft - ThisForm.Left
                 If Change = True Then
-                    ' Here x carries the top value and y the left value, and they are passed to
-                    ' GetFormAppPosition as left, top.
-                    Dim x As Integer = CInt(FrmTop + TopDelta)
-                    Dim y As Integer = CInt(FrmLeft + LeftDelta)
-                    GetFormAppPosition(SEAppl, y, x)
-                    If y = 0 And x = 0 Then
-                        y = FORM_DEF_X
-                        x = FORM_DEF_Y
+                    Dim NewTop As Integer = FrmTop + TopDelta
+                    Dim NewLeft As Integer = FrmLeft + LeftDelta
+                    GetFormAppPosition(SEAppl, NewLeft, NewTop)
+                    If NewLeft = 0 And NewTop = 0 Then
+                        NewLeft = FORM_DEF_X
+                        NewTop = FORM_DEF_Y
                     End If
-                    ThisForm.Top = x
-                    ThisForm.Left = y
+                    ThisForm.Top = NewTop
+                    ThisForm.Left = NewLeft
                     FrmLeft = ThisForm.Left
                     FrmTop = ThisForm.Top
                 End If
@@ -127,8 +125,8 @@ Module ToolBase
             FrmTop = ThisForm.Top
             FrmLeft = ThisForm.Left
         Else
-            FrmTop = CInt(ThisForm.Top + TopDelta)
-            FrmLeft = CInt(ThisForm.Left + LeftDelta)
+            FrmTop = ThisForm.Top + TopDelta
+            FrmLeft = ThisForm.Left + LeftDelta
         End If
     End Sub
 
@@ -194,8 +192,7 @@ Module ToolBase
 #End Region
 
     Friend Function GetSEMPVersion(Appl As SolidEdgeFramework_VALRETIA.Application) As Integer
-        Dim SEVer As String = Appl.Version
-        Dim VersionParts As String() = SEVer.Split("."c)
+        Dim VersionParts As String() = Appl.Version.Split("."c)
         If VersionParts.Length >= 3 Then
             Try
                 Return CInt(VersionParts(2))
@@ -287,10 +284,8 @@ Module ToolBase
 
     Friend Function RegistryPath() As String
         'VALRETIA SE Tools\Tools\<Short Name>
-        Dim RegisterPath As String
         ' With the current constants, this yields "VALRETIA\SE Tools\Version 0\Tools\MacRun".
-        RegisterPath = "VALRETIA\SE Tools\Version " & MY_SE_VERSION & "\Tools\" & MY_SHORT_NAME
-        Return RegisterPath
+        Return "VALRETIA\SE Tools\Version " & MY_SE_VERSION & "\Tools\" & MY_SHORT_NAME
     End Function
 
     ''' <summary>

@@ -1,5 +1,5 @@
 Imports System.IO
-Imports VALRETIATool.VALRETIAToolInterfaces1
+Imports VALRETIATool.VALRETIAToolInterfaces
 
 ''' <summary>
 ''' Tool details for the host add-in. Name and description start as the built-in English texts and
@@ -26,7 +26,7 @@ Public Class VALRETIAToolInfo
     ''' Loads the default language only on the first call. Later calls return the last result, which
     ''' is "" if loading failed.
     ''' </summary>
-    Public Function GetLanguage() As String Implements VALRETIATool.VALRETIAToolInterfaces1.IPBUToolInfo.GetLanguage
+    Public Function GetLanguage() As String Implements IPBUToolInfo.GetLanguage
         If Me.m_Nls Is Nothing Then
             Me.m_Nls = New VALRETIA.Framework.Text.NLS()
             m_culture = SetMyLanguage(MY_TOOL_DEFAULT_LANGUAGE)
@@ -37,34 +37,34 @@ Public Class VALRETIAToolInfo
     ''' <summary>
     ''' Always reloads, even if the same language is already set.
     ''' </summary>
-    Public Sub SetLanguage(Language As String) Implements VALRETIATool.VALRETIAToolInterfaces1.IPBUToolInfo.SetLanguage
+    Public Sub SetLanguage(Language As String) Implements IPBUToolInfo.SetLanguage
         If Me.m_Nls Is Nothing Then
             Me.m_Nls = New VALRETIA.Framework.Text.NLS()
         End If
         m_culture = SetMyLanguage(Language)
     End Sub
 
-    Public Function GetToolShortName() As String Implements VALRETIATool.VALRETIAToolInterfaces1.IPBUToolInfo.GetToolShortName
+    Public Function GetToolShortName() As String Implements IPBUToolInfo.GetToolShortName
         Return MY_SHORT_NAME
     End Function
 
-    Public Function GetToolName() As String Implements VALRETIATool.VALRETIAToolInterfaces1.IPBUToolInfo.GetToolName
+    Public Function GetToolName() As String Implements IPBUToolInfo.GetToolName
         Return Me.m_ToolName
     End Function
 
-    Public Function GetToolDescription() As String Implements VALRETIATool.VALRETIAToolInterfaces1.IPBUToolInfo.GetToolDescription
+    Public Function GetToolDescription() As String Implements IPBUToolInfo.GetToolDescription
         Return Me.m_ToolDescription
     End Function
 
-    Public Function GetToolIndex() As Integer Implements VALRETIATool.VALRETIAToolInterfaces1.IPBUToolInfo.GetToolIndex
+    Public Function GetToolIndex() As Integer Implements IPBUToolInfo.GetToolIndex
         Return MY_TOOL_INDEX
     End Function
 
-    Public Function GetToolKey() As String Implements VALRETIATool.VALRETIAToolInterfaces1.IPBUToolInfo.GetToolKey
+    Public Function GetToolKey() As String Implements IPBUToolInfo.GetToolKey
         Return MY_TOOL_UID
     End Function
 
-    Public Function GetToolSEVersion() As Integer Implements VALRETIATool.VALRETIAToolInterfaces1.IPBUToolInfo.GetToolSEVersion
+    Public Function GetToolSEVersion() As Integer Implements IPBUToolInfo.GetToolSEVersion
         Return MY_SE_VERSION
     End Function
 
@@ -75,8 +75,6 @@ Public Class VALRETIAToolInfo
     ''' </summary>
     Private Function SetMyLanguage(Culture As String) As String
         Dim RC As Integer
-        Dim Tip As String
-        Dim LangFound As Boolean
 
         m_Nls.LangFilePath = ""
         m_Nls.AppName = MY_SHORT_NAME
@@ -102,7 +100,6 @@ Public Class VALRETIAToolInfo
                     MsgBox("Language file error: " & Me.m_Nls.LastError, MsgBoxStyle.Exclamation, MY_NAME)
                     SetMyLanguage = ""
                 Else
-                    LangFound = True
                     SetMyLanguage = MY_TOOL_DEFAULT_LANGUAGE
                 End If
             End If
