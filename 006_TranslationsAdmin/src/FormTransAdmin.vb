@@ -22,7 +22,7 @@ Public Class FormTransAdmin
     Private Const REG_KEY_TOOLS_BASE As String = "Software\VALRETIA\SE Tools"
     Private Const REG_VAL_GLOB_PREF_PATH As String = "GlobalPreferencesPath"
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FormTransAdmin_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         LangKeyList.FullRowSelect = True
         LangKeyList.UseTranslucentSelection = True
         BtnSave.Enabled = False
@@ -226,7 +226,7 @@ Public Class FormTransAdmin
         End If
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles BtnSave.Click
+    Private Sub BtnSave_Click(sender As Object, e As EventArgs) Handles BtnSave.Click
         Translations.SaveToXMLFile(True)
 
     End Sub
@@ -273,16 +273,13 @@ Public Class FormTransAdmin
             CellChanged = True
             ' The key is taken from the row's first-column text and the language by its name, not
             ' its index.
-            Translations.AddTranslation(CType(CboCategory.SelectedItem, LangTranslationsEdit.CategoryTranslated).CatName, CboLang.SelectedItem.Name, CType(e.ListViewItem, ListViewItem).Text, e.NewValue, True)
+            Translations.AddTranslation(CType(CboCategory.SelectedItem, LangTranslationsEdit.CategoryTranslated).CatName, CboLang.SelectedItem.Name, e.ListViewItem.Text, e.NewValue, True)
             BtnSave.Enabled = True
         End If
 
     End Sub
 
-    ''' <summary>
-    ''' Despite its name this handles LangKeyList, not TranslationList.
-    ''' </summary>
-    Private Sub TranslationList_CellRightClick(sender As Object, e As CellRightClickEventArgs) Handles LangKeyList.CellRightClick
+    Private Sub LangKeyList_CellRightClick(sender As Object, e As CellRightClickEventArgs) Handles LangKeyList.CellRightClick
         e.MenuStrip = DecideRightClickMenu(e.Model, e.Column)
     End Sub
 
@@ -315,8 +312,7 @@ Public Class FormTransAdmin
         msgdlg.CurrentCategory = CType(CboCategory.SelectedItem, LangTranslationsEdit.CategoryTranslated).CatName
         msgdlg.ValidateMethod = NewValuesForm.ValidateType.ValidateKey
         result = msgdlg.ShowDialog
-        ' DialogResult.OK has the value 1.
-        If result = 1 Then
+        If result = DialogResult.OK Then
             newKey = msgdlg.TBoxValue1.Text.Trim
             newText = msgdlg.TBoxValue2.Text.Trim
             ' Rejected only when both fields are empty; a key without text, or text without key,
@@ -348,7 +344,7 @@ Public Class FormTransAdmin
         msgdlg.TBoxValue2.Text = currText
         msgdlg.ValidateMethod = NewValuesForm.ValidateType.ValidateKey
         result = msgdlg.ShowDialog
-        If result = 1 Then
+        If result = DialogResult.OK Then
             newKey = msgdlg.TBoxValue1.Text.Trim
             newText = msgdlg.TBoxValue2.Text.Trim
             If Not (String.IsNullOrEmpty(newKey) And String.IsNullOrEmpty(newText)) Then
@@ -367,7 +363,7 @@ Public Class FormTransAdmin
         ' A language with no translations is left in place and no message is shown.
         If TransCount > 0 Then
             ' DefaultButton2 makes "No" the default, so Enter does not delete.
-            result = MsgBox(String.Format("Sollen die Übersetzungen für ""{0}"" in allen Kategorien gelöscht werden ({1} Übersetzungen gefunden)?", Translations.LanguageNameByIndex(LangName), TransCount), MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2)
+            result = MsgBox(String.Format("Sollen die Übersetzungen für ""{0}"" in allen Kategorien gelöscht werden ({1} Übersetzungen gefunden)?", Translations.LanguageNameByCode(LangName), TransCount), MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2)
             If result = DialogResult.Yes Then
                 ' Translations are removed before the language entry itself.
                 Translations.DeleteAllTranslationsForLanguage(LangName)
@@ -389,7 +385,7 @@ Public Class FormTransAdmin
         msgdlg.TransEdit = Translations
         msgdlg.ValidateMethod = NewValuesForm.ValidateType.ValidateLanguage
         result = msgdlg.ShowDialog
-        If result = 1 Then
+        If result = DialogResult.OK Then
             newLang = msgdlg.TBoxValue1.Text.Trim
             Try
                 ' CultureInfo throws for unknown culture names. The language is then not added,
@@ -434,7 +430,7 @@ Public Class FormTransAdmin
         msgdlg.CurrentCategory = ""
         msgdlg.ValidateMethod = NewValuesForm.ValidateType.ValidateCategory
         result = msgdlg.ShowDialog
-        If result = 1 Then
+        If result = DialogResult.OK Then
             newCat = msgdlg.TBoxValue1.Text.Trim
             newText = msgdlg.TBoxValue2.Text.Trim
             If Not String.IsNullOrEmpty(newCat) Then

@@ -49,7 +49,7 @@ Public Class LangTranslationsEdit
         Return Languages.FindIndex(Function(l) String.Equals(l.Code, Code, StringComparison.OrdinalIgnoreCase)) + 1
     End Function
 
-    Public Function LanguageNameByIndex(Code As String) As String
+    Public Function LanguageNameByCode(Code As String) As String
         Return Item(LanguageIndex(Code))
     End Function
 
