@@ -225,12 +225,12 @@ Public Class ToolGlobalPropertiesMain
       Return _LengthUnit
     End Get
     Set(value As String)
-      ' c is declared only so its enum type can be passed. Its value is never set and stays the
+      ' units is declared only so its enum type can be passed. Its value is never set and stays the
       ' enum's zero value.
-      Dim c As ToolOptionsValues.LengthUnits
+      Dim units As ToolOptionsValues.LengthUnits
       ' value must match a description of a LengthUnits member, for example "mm". Anything else is
       ' replaced, not rejected, so a bad entry never raises an error.
-      If ExtensionsEnum.HasEnumDescription(c, value) Then
+      If ExtensionsEnum.HasEnumDescription(units, value) Then
         _LengthUnit = value
       Else
         ' Same fallback as the constructor default.
@@ -250,9 +250,9 @@ Public Class ToolGlobalPropertiesMain
       Return _MassUnit
     End Get
     Set(value As String)
-      ' Only the type of c matters; unknown mass names become "kg".
-      Dim c As ToolOptionsValues.MassUnits
-      If ExtensionsEnum.HasEnumDescription(c, value) Then
+      ' Only the type of units matters; unknown mass names become "kg".
+      Dim units As ToolOptionsValues.MassUnits
+      If ExtensionsEnum.HasEnumDescription(units, value) Then
         _MassUnit = value
       Else
         ' Same fallback as the constructor default.
@@ -273,10 +273,10 @@ Public Class ToolGlobalPropertiesMain
       Return _VolumeUnit
     End Get
     Set(value As String)
-      ' Only the type of c matters; a name not found among the VolumeUnits descriptions is
+      ' Only the type of units matters; a name not found among the VolumeUnits descriptions is
       ' replaced.
-      Dim c As ToolOptionsValues.VolumeUnits
-      If ExtensionsEnum.HasEnumDescription(c, value) Then
+      Dim units As ToolOptionsValues.VolumeUnits
+      If ExtensionsEnum.HasEnumDescription(units, value) Then
         _VolumeUnit = value
       Else
         ' Same fallback as the constructor default.
@@ -297,10 +297,10 @@ Public Class ToolGlobalPropertiesMain
       Return _SurfaceUnit
     End Get
     Set(value As String)
-      ' Only the type of c matters; a name not found among the SurfaceUnits descriptions is
+      ' Only the type of units matters; a name not found among the SurfaceUnits descriptions is
       ' replaced.
-      Dim c As ToolOptionsValues.SurfaceUnits
-      If ExtensionsEnum.HasEnumDescription(c, value) Then
+      Dim units As ToolOptionsValues.SurfaceUnits
+      If ExtensionsEnum.HasEnumDescription(units, value) Then
         _SurfaceUnit = value
       Else
         ' Same fallback as the constructor default.
@@ -321,10 +321,10 @@ Public Class ToolGlobalPropertiesMain
       Return _VelocityUnit
     End Get
     Set(value As String)
-      ' Only the type of c matters; a name not found among the VelocityUnits descriptions is
+      ' Only the type of units matters; a name not found among the VelocityUnits descriptions is
       ' replaced.
-      Dim c As ToolOptionsValues.VelocityUnits
-      If ExtensionsEnum.HasEnumDescription(c, value) Then
+      Dim units As ToolOptionsValues.VelocityUnits
+      If ExtensionsEnum.HasEnumDescription(units, value) Then
         _VelocityUnit = value
       Else
         ' Same fallback as the constructor default.
@@ -344,9 +344,9 @@ Public Class ToolGlobalPropertiesMain
       Return _TimeUnit
     End Get
     Set(value As String)
-      ' Only the type of c matters; a name not found among the TimeUnits descriptions becomes "s".
-      Dim c As ToolOptionsValues.TimeUnits
-      If ExtensionsEnum.HasEnumDescription(c, value) Then
+      ' Only the type of units matters; a name not found among the TimeUnits descriptions becomes "s".
+      Dim units As ToolOptionsValues.TimeUnits
+      If ExtensionsEnum.HasEnumDescription(units, value) Then
         _TimeUnit = value
       Else
         ' Same fallback as the constructor default.
